@@ -1,5 +1,5 @@
 <%@ Page Language="VB" AutoEventWireup="false" MasterPageFile="~/Radiology/RadiologyMaster.master"
-    CodeFile="RadiologyResultStatus.aspx.vb" Inherits="Radiology_RadiologyResultStatus" %>
+    CodeBehind="RadiologyResultStatus.aspx.vb" Inherits="Radiology_RadiologyResultStatus" %>
 
 <asp:Content ID="Content1" ContentPlaceHolderID="head" runat="server">
      <script src='../js/common_util.js'></script>
@@ -20,8 +20,8 @@
                     Processing.. Please Wait...</div>
             </ProgressTemplate>
         </asp:UpdateProgress>
-        <div>
-        <asp:UpdatePanel ID="UpdParameter" runat="server" Style="width: 100%;margin-top:0px !important;">
+        <div style="width: 100%;margin-top:0px !important;">
+        <asp:UpdatePanel ID="UpdParameter" runat="server">
             <ContentTemplate>
                 <div style="width:100%;">  <table style="font-size: 1.0em; width: 100%;" cellpadding="0">
                         <colgroup>
@@ -178,9 +178,10 @@
                            <asp:Repeater ID="RptBillDetails" runat="server">
                         <HeaderTemplate>
                         <tr>
-                        < th scope="col" style="text-align:center;width:3% !important;"> SlNo.</ th >
+                        <th scope="col" style="text-align:center;width:3% !important;"> SlNo.</th>
+                                 <th scope="col" >PT No</th>
                                  <th scope="col" >PT Name</th>
-                                <th scope="col" >Rad Order No</th>
+                                <th scope="col" class='HidOrder'>Rad Order No</th>
                                 <th scope="col" >Bill No</th>
                                 <th scope="col" >Bill Date</th>
                                 <th scope="col" >Sex</th>
@@ -239,7 +240,7 @@
                                     <%#IIf(Container.DataItem("bdc_radaccepted") = "Y", "<img alt='Entered' src='../img/checkmark.png' />", "--")%>
                                 </td>
                                 <td style="">
-                                    <%#IIf(Container.DataItem("scan_enterd") = "Y", "<img alt='Entered' src='../img/checkmark.png' />", "--")%>
+                                    <%#IIf(Container.DataItem("scan_entered") = "Y", "<img alt='Entered' src='../img/checkmark.png' />", "--")%>
                                 </td>
                                 <td style="">
                                     <%#IIf(Container.DataItem("scan_checked") = "Y", "<img alt='Checked' src='../img/checkmark.png' />", "--")%>
