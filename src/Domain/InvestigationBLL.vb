@@ -1,0 +1,5 @@
+Namespace Cylaza.Sysatro.CAS.Domain
+    ''' <summary>Not read by the Result Status page, which only creates it.</summary>
+    Public Class InvestigationBLL
+    End Class
+End Namespace
