@@ -1,5 +1,5 @@
 #!/usr/bin/env bash
-# ./run.sh test   installs what is missing, starts PostgreSQL and the site on a fresh database with the
+# ./run.sh test   installs what is missing (Debian's and npm's packages), starts PostgreSQL and the site on a fresh database with the
 #                 tests' data, builds, runs the tests and stops what it started.
 # ./run.sh start  builds and serves http://127.0.0.1:8080/Radiology/RadiologyResultStatus.aspx (Ctrl+C stops).
 set -euo pipefail
@@ -15,6 +15,7 @@ install() {
         apt-get update -qq
         DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $need >/dev/null
     fi
+    (cd src && npm ci --no-audit --no-fund --loglevel=error)
 }
 
 sql() { su postgres -c "psql -qtA -v ON_ERROR_STOP=1 $*"; }
