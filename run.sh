@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
-# ./run.sh test   installs what is missing (Debian's and npm's packages), starts PostgreSQL and the site on a fresh database with the
-#                 tests' data, builds, runs the tests and stops what it started.
+# ./run.sh test   installs what is missing (Debian's and npm's packages), starts PostgreSQL and the site
+#                 on a fresh database with the tests' data, builds, runs the tests and stops what it started.
 # ./run.sh start  builds and serves http://127.0.0.1:8080/Radiology/RadiologyResultStatus.aspx (Ctrl+C stops).
 set -euo pipefail
 cd "$(dirname "$0")"
@@ -8,7 +8,7 @@ root=$PWD
 
 install() {
     local need=""
-    for p in mono-complete mono-fastcgi-server4 nginx-light postgresql; do
+    for p in mono-complete mono-fastcgi-server4 nginx-light postgresql curl; do
         dpkg -s "$p" >/dev/null 2>&1 || need="$need $p"
     done
     if [ -n "$need" ]; then
@@ -20,6 +20,8 @@ install() {
 
 sql() { su postgres -c "psql -qtA -v ON_ERROR_STOP=1 $*"; }
 
+load() { PGPASSWORD=radiology psql -h localhost -U radiology -d radiology -q -v ON_ERROR_STOP=1 -f "$1"; }
+
 database() {
     service postgresql start >/dev/null
     [ -n "$(sql "-c \"SELECT 1 FROM pg_roles WHERE rolname = 'radiology'\"")" ] ||
@@ -27,7 +29,7 @@ database() {
     [ "$1" = fresh ] && sql "-c 'DROP DATABASE IF EXISTS radiology'"
     if [ -z "$(sql "-c \"SELECT 1 FROM pg_database WHERE datname = 'radiology'\"")" ]; then
         sql "-c 'CREATE DATABASE radiology OWNER radiology'"
-        PGPASSWORD=radiology psql -h localhost -U radiology -d radiology -q -v ON_ERROR_STOP=1 -f src/App_Data/schema.sql
+        load src/App_Data/schema.sql
     fi
 }
 
@@ -54,7 +56,7 @@ case "${1:-}" in
 test)
     install
     database fresh
-    PGPASSWORD=radiology psql -h localhost -U radiology -d radiology -q -v ON_ERROR_STOP=1 -f tests/data.sql
+    load tests/data.sql
     build
     site
     dotnet test tests -nologo
