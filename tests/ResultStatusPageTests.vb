@@ -32,6 +32,10 @@ Public Class ResultStatusPageTests
         Return WebUtility.HtmlDecode(Regex.Match(input, "value=""([^""]*)""").Groups(1).Value)
     End Function
 
+    Private Shared Function Day(ByVal daysFromToday As Integer) As String
+        Return Date.Today.AddDays(daysFromToday).ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
+    End Function
+
     Private Shared Function LoadAjax(ByVal browser As HttpClient, ByVal type As String, ByVal filter As String) As String
         Dim body As New StringContent("{""paramData"":{""Type"":""" & type & """,""sFilter"":""" & filter & """}}", Text.Encoding.UTF8, "application/json")
         Return Regex.Unescape(browser.PostAsync(PagePath & "/LoadAjax", body).Result.Content.ReadAsStringAsync().Result)
@@ -48,9 +52,8 @@ Public Class ResultStatusPageTests
     <InlineData("OC2", "OTHER OUTLET", "JOHN SMITH", False)>
     Public Sub OpenListsTodaysRadiologyLinesOfTheOutlet(ByVal outletCode As String, ByVal shown As String, ByVal otherOutlet As String, ByVal orderColumnsHidden As Boolean)
         Dim html As String = SignIn(NewBrowser(), outletCode)
-        Dim today As String = Date.Today.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
-        Assert.Equal(today, FieldValue(html, Field & "txtFromDate"))
-        Assert.Equal(today, FieldValue(html, Field & "txtToDate"))
+        Assert.Equal(Day(0), FieldValue(html, Field & "txtFromDate"))
+        Assert.Equal(Day(0), FieldValue(html, Field & "txtToDate"))
         Assert.Contains(shown, html)
         Assert.DoesNotContain(otherOutlet, html)
         Assert.DoesNotContain("OLD CASE", html)
@@ -87,8 +90,7 @@ Public Class ResultStatusPageTests
     <Fact>
     Public Sub SearchOfOtherDaysListsTheirLinesWithFlagsUnset()
         Dim browser As HttpClient = NewBrowser()
-        Dim day As String = Date.Today.AddDays(-3).ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture)
-        Dim html As String = PostBack(browser, SignIn(browser), "btnSearch", "txtFromDate", day, "txtToDate", day)
+        Dim html As String = PostBack(browser, SignIn(browser), "btnSearch", "txtFromDate", Day(-3), "txtToDate", Day(-3))
         Assert.Contains("OLD CASE", html)
         Assert.DoesNotContain("JOHN SMITH", html)
         Assert.DoesNotContain("checkmark.png", html)
@@ -119,7 +121,7 @@ Public Class ResultStatusPageTests
         Dim browser As HttpClient = NewBrowser()
         Dim html As String = PostBack(browser, SignIn(browser), "btnClear", "txtPtName", "jones", "cmdStatus", "P", "txtFromDate", "01/01/2026")
         Assert.Equal("", FieldValue(html, Field & "txtPtName"))
-        Assert.Equal(Date.Today.ToString("dd/MM/yyyy", Globalization.CultureInfo.InvariantCulture), FieldValue(html, Field & "txtFromDate"))
+        Assert.Equal(Day(0), FieldValue(html, Field & "txtFromDate"))
         Assert.Contains("<option selected=""selected"" value=""ALL"">", html)
         Assert.Contains("JOHN SMITH", html)
     End Sub
