@@ -18,7 +18,7 @@ Public Class ResultStatusPageTests
         Dim form As New Dictionary(Of String, String) From {{Field & "cmbSearch", "AW"}, {Field & "cmdStatus", "ALL"}}
         For Each input As Match In Regex.Matches(html, "<input[^>]*>")
             Dim name As Match = Regex.Match(input.Value, "name=""([^""]*)""")
-            If name.Success AndAlso Not input.Value.Contains("type=""button""") Then form(name.Groups(1).Value) = FieldValue(html, name.Groups(1).Value)
+            If name.Success AndAlso Not input.Value.Contains("type=""button""") Then form(name.Groups(1).Value) = InputValue(input.Value)
         Next
         For i As Integer = 0 To fields.Length - 1 Step 2
             form(Field & fields(i)) = fields(i + 1)
@@ -28,7 +28,10 @@ Public Class ResultStatusPageTests
     End Function
 
     Private Shared Function FieldValue(ByVal html As String, ByVal name As String) As String
-        Dim input As String = Regex.Match(html, "<input[^>]*name=""" & Regex.Escape(name) & """[^>]*>").Value
+        Return InputValue(Regex.Match(html, "<input[^>]*name=""" & Regex.Escape(name) & """[^>]*>").Value)
+    End Function
+
+    Private Shared Function InputValue(ByVal input As String) As String
         Return WebUtility.HtmlDecode(Regex.Match(input, "value=""([^""]*)""").Groups(1).Value)
     End Function
 
