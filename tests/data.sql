@@ -4,8 +4,8 @@ INSERT INTO progroup VALUES ('PG1', 'HO1', 'X-Ray'), ('PG2', 'HO1', 'Ultrasound'
 INSERT INTO procategory VALUES ('C1', 'Plain Radiography', 'R'), ('C2', 'Sonography', 'R'), ('C3', 'Tomography', 'R'), ('L1', 'Haematology', 'L');
 INSERT INTO prodescription VALUES ('XR01', 'HO1', 'Chest X-Ray PA View', 'PG1', 'C1'), ('US01', 'HO1', 'Ultrasound Abdomen', 'PG2', 'C2'),
     ('CT01', 'HO1', 'CT Brain Plain', 'PG3', 'C3'), ('LB01', 'HO1', 'Complete Blood Count', 'PG1', 'L1');
-INSERT INTO doctor VALUES ('D1', 'Dr Anil Kumar'), ('D2', 'Dr Beena Das');
-INSERT INTO markedradiologist VALUES ('U1', 'HO1', 'D1');
+INSERT INTO doctor VALUES ('D1', 'Dr Anil Kumar'), ('D2', 'Dr Beena Das'), ('D3', 'Dr D''Souza');
+INSERT INTO markedradiologist VALUES ('U1', 'HO1', 'D1'), ('U1', 'HO1', 'D3');
 INSERT INTO billmast VALUES
     ('S1', '100001', 'HO1', 'OC1', '0000000123', 'JOHN SMITH', 'MG ROAD', '9876543210', 'M', '45', 'C'),
     ('S2', '100002', 'HO1', 'OC1', '1230000000', 'MARY JONES', 'PARK STREET', '9123400000', 'F', '30', 'R'),

@@ -231,7 +231,7 @@
                                     <%#Container.DataItem("bmc_cacr")%>
                                 </td>
                                 <td style="word-break:break-all;">
-                                    <%#Container.DataItem("pdc_desc")%>
+                                    <%#HttpUtility.HtmlEncode(Container.DataItem("pdc_desc"))%>
                                 </td>
                                 <td style="">
                                     <%#CheckNull(Container.DataItem("scan_entdate"), "Y"c)%>

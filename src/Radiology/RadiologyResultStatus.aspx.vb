@@ -54,7 +54,13 @@ Partial Class Radiology_RadiologyResultStatus
     End Sub
 
     Private Shared Function HighlightFilter(ByVal text As String, ByVal filter As String) As String
-        Return Regex.Replace(text, Regex.Escape(filter), "<span style='color:red'>" & System.Web.HttpUtility.HtmlEncode(filter).Replace("$", "$$") & "</span>", RegexOptions.IgnoreCase)
+        ' Split keeps each match at an odd index; the text between is encoded, so a stored name shows as text.
+        Return String.Concat(Regex.Split(text, "(" & Regex.Escape(filter) & ")", RegexOptions.IgnoreCase).Select(Function(part, i) If(i Mod 2 = 0, System.Web.HttpUtility.HtmlEncode(part), "<span style='color:red'>" & System.Web.HttpUtility.HtmlEncode(filter) & "</span>")))
+    End Function
+
+    ' A stored name as a script string in an attribute; "%" too, as a javascript: link decodes it.
+    Private Shared Function ScriptText(ByVal value As Object) As String
+        Return System.Web.HttpUtility.HtmlAttributeEncode(System.Web.HttpUtility.JavaScriptStringEncode(value.ToString).Replace("%", "\u0025"))
     End Function
 
     Private Shared Function SqlText(ByVal value As String) As String
@@ -263,7 +269,7 @@ Partial Class Radiology_RadiologyResultStatus
                         sbstring.AppendLine("<Ul>")
                     End If
                     For Each row As DataRow In dtResult.Rows
-                        sbstring.AppendLine("<li><a href=""javascript:InsertProc('" & row("PDC_DESC").ToString & "','" & row("pd_code") & "');"">" & HighlightFilter(row("PDC_DESC").ToString, paramData("sFilter")) & "</a></li>")
+                        sbstring.AppendLine("<li><a href=""javascript:InsertProc('" & ScriptText(row("PDC_DESC")) & "','" & row("pd_code") & "');"">" & HighlightFilter(row("PDC_DESC").ToString, paramData("sFilter")) & "</a></li>")
                     Next
                     If dtResult.Rows.Count > 0 Then
                         sbstring.AppendLine("</Ul>")
@@ -278,7 +284,7 @@ Partial Class Radiology_RadiologyResultStatus
                         sbstring.AppendLine("<Ul>")
                     End If
                     For Each row As DataRow In dtResult.Rows
-                        sbstring.AppendLine("<li><a href="" javascript:InsertProGroup('" & row("PGC_DESC").ToString & "','" & row("PG_CODE") & "');""> " & HighlightFilter(row("PGC_DESC").ToString, paramData("sFilter")) & "</a></li>")
+                        sbstring.AppendLine("<li><a href="" javascript:InsertProGroup('" & ScriptText(row("PGC_DESC")) & "','" & row("PG_CODE") & "');""> " & HighlightFilter(row("PGC_DESC").ToString, paramData("sFilter")) & "</a></li>")
                     Next
                     If dtResult.Rows.Count > 0 Then
                         sbstring.AppendLine("</Ul>")
@@ -294,7 +300,7 @@ Partial Class Radiology_RadiologyResultStatus
                         sbstring.AppendLine("<Ul>")
                     End If
                     For Each row As DataRow In dtResult.Rows
-                        sbstring.AppendLine("<li><a href="" javascript:InsertProCategory('" & row("PCC_DESC").ToString & "','" & row("PC_CODE") & "');""> " & HighlightFilter(row("PCC_DESC").ToString, paramData("sFilter")) & "</a></li>")
+                        sbstring.AppendLine("<li><a href="" javascript:InsertProCategory('" & ScriptText(row("PCC_DESC")) & "','" & row("PC_CODE") & "');""> " & HighlightFilter(row("PCC_DESC").ToString, paramData("sFilter")) & "</a></li>")
                     Next
                     If dtResult.Rows.Count > 0 Then
                         sbstring.AppendLine("</Ul>")
@@ -309,7 +315,7 @@ Partial Class Radiology_RadiologyResultStatus
                     If dtResult.Rows.Count > 0 Then
                         sbstring.AppendLine("<Ul>")
                         For Each row As DataRow In dtResult.Rows
-                            sbstring.AppendLine("<li><a href='javascript:void(0)' onclick=""javascript:InsertRadiolgist('" & row("DOC_NAME") & "','" & row("do_Code") & "');"">" & HighlightFilter(row("DOC_NAME").ToString, paramData("sFilter")) & "</a></li>")
+                            sbstring.AppendLine("<li><a href='javascript:void(0)' onclick=""javascript:InsertRadiolgist('" & ScriptText(row("DOC_NAME")) & "','" & row("do_Code") & "');"">" & HighlightFilter(row("DOC_NAME").ToString, paramData("sFilter")) & "</a></li>")
                         Next
                         sbstring.AppendLine("</Ul>")
                     Else
