@@ -275,7 +275,7 @@ Partial Class Radiology_RadiologyResultStatus
                         sbstring.AppendLine("</Ul>")
                     Else
                         sbstring.AppendLine("<Ul>")
-                        sbstring.AppendLine("<li><a><span style='color:red'>" & "No Data Found" & "</span></a><li>")
+                        sbstring.AppendLine("<li><a><span style='color:red'>" & "No Data Found" & "</span></a></li>")
                         sbstring.AppendLine("</Ul>")
                     End If
                 Case "Progroup"
@@ -320,7 +320,7 @@ Partial Class Radiology_RadiologyResultStatus
                         sbstring.AppendLine("</Ul>")
                     Else
                         sbstring.AppendLine("<Ul>")
-                        sbstring.AppendLine("<li><a><span style='color:red'>" & "No Data Found" & "</span></a><li>")
+                        sbstring.AppendLine("<li><a><span style='color:red'>" & "No Data Found" & "</span></a></li>")
                         sbstring.AppendLine("</Ul>")
                     End If
             End Select
