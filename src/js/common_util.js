@@ -28,6 +28,10 @@ function lookupList() {
 $(document).on('input', Object.keys(lookups).map(function (id) { return 'input[id$=_' + id + ']'; }).join(','), function () {
     var box = $(this), filter = box.val();
     PageMethods.LoadAjax({ Type: lookups[this.id.split('_').pop()].type, sFilter: filter }, function (html) {
+        // "0" is the page method's answer when the list could not be loaded.
+        if (html === '0') {
+            html = "<span style='color:red'>Error on loading list</span>";
+        }
         // An answer to older text, or for a box that a postback has since replaced, is not shown.
         if (box.val() === filter && document.body.contains(box[0])) {
             lookupList().html(html).css({ left: box.offset().left, top: box.offset().top + box.outerHeight() }).show();
