@@ -77,7 +77,7 @@ Public Class ResultStatusPageTests
     <InlineData("JOHN SMITH", "MARY JONES", "txtTest", "Chest", "hdnTest", "XR01")>
     <InlineData("MARY JONES", "JOHN SMITH", "txtProGroup", "Ultra", "hdnProGroup", "PG2")>
     <InlineData("ALAN PRINT", "JOHN SMITH", "txtCategory", "Tomo", "hdncatcode", "C3")>
-    <InlineData("MARY JONES", "JOHN SMITH", "txtAssignedDr", "Anil", "hdnAssihnedDr", "D1")>
+    <InlineData("MARY JONES", "JOHN SMITH", "txtAssignedDr", "Anil", "hdnAssignedDr", "D1")>
     <InlineData("ALAN PRINT", "JOHN SMITH", "txtOrderNo", "7003")>
     <InlineData("JOHN SMITH", "MARY JONES", "txtKeyword", "FRACTURE")>
     <InlineData("JOHN SMITH", "NO RESULT", "cmdStatus", "E")>

@@ -134,7 +134,7 @@
                             </td>
                             <td>
                                 <input class="Search" style="width:81%;" type="text" runat="server" id="txtAssignedDr" />     
-                                <input type="hidden" id="hdnAssihnedDr" runat="server" />
+                                <input type="hidden" id="hdnAssignedDr" runat="server" />
                             </td>
 
                         </tr>

@@ -136,13 +136,13 @@ Partial Public Class Radiology_RadiologyResultStatus
     Protected WithEvents txtAssignedDr As Global.System.Web.UI.HtmlControls.HtmlInputText
 
     '''<summary>
-    '''hdnAssihnedDr control.
+    '''hdnAssignedDr control.
     '''</summary>
     '''<remarks>
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents hdnAssihnedDr As Global.System.Web.UI.HtmlControls.HtmlInputHidden
+    Protected WithEvents hdnAssignedDr As Global.System.Web.UI.HtmlControls.HtmlInputHidden
 
     '''<summary>
     '''txtOrderNo control.

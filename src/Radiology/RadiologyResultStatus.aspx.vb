@@ -45,7 +45,7 @@ Partial Class Radiology_RadiologyResultStatus
         txtCategory.Value = ""
         hdncatcode.Value = ""
         txtAssignedDr.Value = ""
-        hdnAssihnedDr.Value = ""
+        hdnAssignedDr.Value = ""
         txtKeyword.Value = ""
         cmdStatus.SelectedIndex = 0
         cmbSearch.SelectedIndex = 0
@@ -196,7 +196,7 @@ Partial Class Radiology_RadiologyResultStatus
             End If
 
             If txtAssignedDr.Value.Trim.Length > 0 Then
-                sbFilterQry.AppendLine("  AND (billdetl.BMC_SLNO,billdetl.BMC_CNT ,billdetl.PD_CODE )  in (select  AssignStudy.BMC_SLNO,AssignStudy.BMC_CNT ,AssignStudy.PD_CODE from AssignStudy where DO_CODE ='" & SqlText(hdnAssihnedDr.Value) & "' ) ")
+                sbFilterQry.AppendLine("  AND (billdetl.BMC_SLNO,billdetl.BMC_CNT ,billdetl.PD_CODE )  in (select  AssignStudy.BMC_SLNO,AssignStudy.BMC_CNT ,AssignStudy.PD_CODE from AssignStudy where DO_CODE ='" & SqlText(hdnAssignedDr.Value) & "' ) ")
             End If
             If txtKeyword.Value.Trim <> "" Then
                 If cmbSearch.Value = "AW" Then

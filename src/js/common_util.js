@@ -14,7 +14,7 @@ var lookups = {
     txtTest: { type: 'Test', code: 'hdnTest' },
     txtProGroup: { type: 'Progroup', code: 'hdnProGroup' },
     txtCategory: { type: 'ProCategory', code: 'hdncatcode' },
-    txtAssignedDr: { type: 'Radiologist', code: 'hdnAssihnedDr' }
+    txtAssignedDr: { type: 'Radiologist', code: 'hdnAssignedDr' }
 };
 
 function lookupList() {
