@@ -133,8 +133,8 @@ Public Class ResultStatusPageTests
     <InlineData("Test", "chest", "InsertProc('Chest X-Ray PA View','XR01')")>
     <InlineData("Progroup", "ultra", "InsertProGroup('Ultrasound','PG2')")>
     <InlineData("ProCategory", "", "InsertProCategory('Tomography','C3')")>
-    <InlineData("Radiologist", "anil", "InsertRadiolgist('Dr Anil Kumar','D1')")>
-    <InlineData("Radiologist", "souza", "InsertRadiolgist('Dr D\u0027Souza','D3');"">Dr D&#39;<span style='color:red'>souza</span>")>
+    <InlineData("Radiologist", "anil", "InsertRadiologist('Dr Anil Kumar','D1')")>
+    <InlineData("Radiologist", "souza", "InsertRadiologist('Dr D\u0027Souza','D3');"">Dr D&#39;<span style='color:red'>souza</span>")>
     <InlineData("Test", "blood", "No Data Found")>
     <InlineData("Radiologist", "beena", "No Data Found")>
     Public Sub LookupListsWhatMatches(ByVal type As String, ByVal filter As String, ByVal expected As String)

@@ -10,7 +10,7 @@ Partial Class Radiology_RadiologyResultStatus
     Dim _genFun As New GenFunction
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         _genFun.CheckSession()
-        _genFun.RunScript(Me, "ChanegActive();", True)
+        _genFun.RunScript(Me, "ChangeActive();", True)
         If Not Page.IsPostBack Then
             txtFromDate.Value = Date.Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
             txtToDate.Value = Date.Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
@@ -315,7 +315,7 @@ Partial Class Radiology_RadiologyResultStatus
                     If dtResult.Rows.Count > 0 Then
                         sbstring.AppendLine("<Ul>")
                         For Each row As DataRow In dtResult.Rows
-                            sbstring.AppendLine("<li><a href='javascript:void(0)' onclick=""javascript:InsertRadiolgist('" & ScriptText(row("DOC_NAME")) & "','" & row("do_Code") & "');"">" & HighlightFilter(row("DOC_NAME").ToString, paramData("sFilter")) & "</a></li>")
+                            sbstring.AppendLine("<li><a href='javascript:void(0)' onclick=""javascript:InsertRadiologist('" & ScriptText(row("DOC_NAME")) & "','" & row("do_Code") & "');"">" & HighlightFilter(row("DOC_NAME").ToString, paramData("sFilter")) & "</a></li>")
                         Next
                         sbstring.AppendLine("</Ul>")
                     Else

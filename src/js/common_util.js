@@ -57,7 +57,7 @@ function InsertProCategory(description, code) {
     insertLookup('txtCategory', description, code);
 }
 
-function InsertRadiolgist(description, code) {
+function InsertRadiologist(description, code) {
     insertLookup('txtAssignedDr', description, code);
 }
 
@@ -73,7 +73,7 @@ function ShowError(title, message) {
     $('<div></div>').text(message).dialog({ title: title, modal: true });
 }
 
-function ChanegActive() {
+function ChangeActive() {
     $('.Menu a').filter(function () { return this.pathname === location.pathname; }).addClass('active');
 }
 
