@@ -15,7 +15,7 @@ Public Class ResultStatusPageTests
 
     ''' <summary>Posts the page back as a browser does when a button is clicked: every input but the buttons, with the given fields changed.</summary>
     Private Shared Function PostBack(ByVal browser As HttpClient, ByVal html As String, ByVal button As String, ByVal ParamArray fields() As String) As String
-        Dim form As New Dictionary(Of String, String) From {{Field & "cmbSearch", "AW"}, {Field & "cmdStatus", "ALL"}}
+        Dim form As New Dictionary(Of String, String) From {{Field & "cmbSearch", "AW"}, {Field & "cmbStatus", "ALL"}}
         For Each input As Match In Regex.Matches(html, "<input[^>]*>")
             Dim name As Match = Regex.Match(input.Value, "name=""([^""]*)""")
             If name.Success AndAlso Not input.Value.Contains("type=""button""") Then form(name.Groups(1).Value) = InputValue(input.Value)
@@ -80,9 +80,9 @@ Public Class ResultStatusPageTests
     <InlineData("MARY JONES", "JOHN SMITH", "txtAssignedDr", "Anil", "hdnAssignedDr", "D1")>
     <InlineData("ALAN PRINT", "JOHN SMITH", "txtOrderNo", "7003")>
     <InlineData("JOHN SMITH", "MARY JONES", "txtKeyword", "FRACTURE")>
-    <InlineData("JOHN SMITH", "NO RESULT", "cmdStatus", "E")>
-    <InlineData("MARY JONES", "JOHN SMITH", "cmdStatus", "C")>
-    <InlineData("ALAN PRINT", "MARY JONES", "cmdStatus", "P")>
+    <InlineData("JOHN SMITH", "NO RESULT", "cmbStatus", "E")>
+    <InlineData("MARY JONES", "JOHN SMITH", "cmbStatus", "C")>
+    <InlineData("ALAN PRINT", "MARY JONES", "cmbStatus", "P")>
     Public Sub SearchListsOnlyTheMatchingLines(ByVal shown As String, ByVal hidden As String, ByVal ParamArray fields() As String)
         Dim browser As HttpClient = NewBrowser()
         Dim html As String = PostBack(browser, SignIn(browser), "btnSearch", fields)
@@ -122,7 +122,7 @@ Public Class ResultStatusPageTests
     <Fact>
     Public Sub ClearResetsTheFieldsAndListsTodaysLines()
         Dim browser As HttpClient = NewBrowser()
-        Dim html As String = PostBack(browser, SignIn(browser), "btnClear", "txtPtName", "jones", "cmdStatus", "P", "txtFromDate", "01/01/2026")
+        Dim html As String = PostBack(browser, SignIn(browser), "btnClear", "txtPtName", "jones", "cmbStatus", "P", "txtFromDate", "01/01/2026")
         Assert.Equal("", FieldValue(html, Field & "txtPtName"))
         Assert.Equal(Day(0), FieldValue(html, Field & "txtFromDate"))
         Assert.Contains("<option selected=""selected"" value=""ALL"">", html)

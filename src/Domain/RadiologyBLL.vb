@@ -4,7 +4,7 @@ Imports Npgsql
 Namespace Cylaza.Sysatro.CAS.Domain
     ''' <summary>Radiology data of the hospital database (PostgreSQL, the connection string "Radiology" of Web.config).</summary>
     Public Class RadiologyBLL
-        Public Function GetRadiologyParaMeterSettings(ByVal hoCode As String, ByVal outletCode As String) As RadiologyParameterDTO
+        Public Function GetRadiologyParameterSettings(ByVal hoCode As String, ByVal outletCode As String) As RadiologyParameterDTO
             Dim objDTO As New RadiologyParameterDTO
             Dim dt As DataTable = GetDataTable("SELECT orderacceptencerequresultentry FROM radiologyparameter WHERE ho_code = @p0 AND oc_code = @p1", hoCode, outletCode)
             If dt.Rows.Count > 0 Then

@@ -98,7 +98,7 @@
                                     Status</label>
                             </td>
                             <td>
-                                <select id="cmdStatus" runat="server" class="Search" style="width:85%;">
+                                <select id="cmbStatus" runat="server" class="Search" style="width:85%;">
                                     <option selected value="ALL">Select</option>
                                     <option value="E">Entered</option>
                                     <option value="C">Checked</option>

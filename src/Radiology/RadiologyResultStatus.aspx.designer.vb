@@ -73,13 +73,13 @@ Partial Public Class Radiology_RadiologyResultStatus
     Protected WithEvents txtPtAddress As Global.System.Web.UI.HtmlControls.HtmlInputText
 
     '''<summary>
-    '''cmdStatus control.
+    '''cmbStatus control.
     '''</summary>
     '''<remarks>
     '''Auto-generated field.
     '''To modify move field declaration from designer file to code-behind file.
     '''</remarks>
-    Protected WithEvents cmdStatus As Global.System.Web.UI.HtmlControls.HtmlSelect
+    Protected WithEvents cmbStatus As Global.System.Web.UI.HtmlControls.HtmlSelect
 
     '''<summary>
     '''txtMobile control.

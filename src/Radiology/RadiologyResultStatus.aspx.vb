@@ -16,7 +16,7 @@ Partial Class Radiology_RadiologyResultStatus
             txtToDate.Value = Date.Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
             Dim objBL As New RadiologyBLL
             Dim objDTO As New RadiologyParameterDTO
-            objDTO = objBL.GetRadiologyParaMeterSettings(Session("HoCode"), Session("OutletCode"))
+            objDTO = objBL.GetRadiologyParameterSettings(Session("HoCode"), Session("OutletCode"))
             hidOrderViewStatus.Value = objDTO.orderAcceptenceRequResultEntry
 
             FillRepeater()
@@ -47,7 +47,7 @@ Partial Class Radiology_RadiologyResultStatus
         txtAssignedDr.Value = ""
         hdnAssignedDr.Value = ""
         txtKeyword.Value = ""
-        cmdStatus.SelectedIndex = 0
+        cmbStatus.SelectedIndex = 0
         cmbSearch.SelectedIndex = 0
         txtPtNo.Focus()
         FillRepeater()
@@ -179,11 +179,11 @@ Partial Class Radiology_RadiologyResultStatus
             If txtOrderNo.Value.Trim.Length > 0 Then
                 sbFilterQry.Append("AND BDC_RADORDERNO like '%" & SqlText(txtOrderNo.Value.Trim) & "%' ")
             End If
-            If cmdStatus.Value = "E" Then
+            If cmbStatus.Value = "E" Then
                 sbFilterQry.Append("AND SCAN_ENTERED='Y' ")
-            ElseIf cmdStatus.Value = "C" Then
+            ElseIf cmbStatus.Value = "C" Then
                 sbFilterQry.Append("AND SCAN_CHECKED='Y' ")
-            ElseIf cmdStatus.Value = "P" Then
+            ElseIf cmbStatus.Value = "P" Then
                 sbFilterQry.Append("AND SCAN_PRINTED='Y' ")
             End If
 
