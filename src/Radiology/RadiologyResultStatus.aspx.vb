@@ -3,7 +3,6 @@ Imports Cylaza.Sysatro.CAS.Domain
 Imports System.Data
 Imports System.Text.RegularExpressions
 Imports System.Web.Services
-Imports System.IO
 
 Partial Class Radiology_RadiologyResultStatus
     Inherits System.Web.UI.Page
@@ -15,8 +14,7 @@ Partial Class Radiology_RadiologyResultStatus
             txtFromDate.Value = Date.Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
             txtToDate.Value = Date.Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture)
             Dim objBL As New RadiologyBLL
-            Dim objDTO As New RadiologyParameterDTO
-            objDTO = objBL.GetRadiologyParameterSettings(Session("HoCode"), Session("OutletCode"))
+            Dim objDTO As RadiologyParameterDTO = objBL.GetRadiologyParameterSettings(Session("HoCode"), Session("OutletCode"))
             hidOrderViewStatus.Value = objDTO.orderAcceptenceRequResultEntry
 
             FillRepeater()
@@ -77,7 +75,7 @@ Partial Class Radiology_RadiologyResultStatus
 
             Dim objBL As New RadiologyBLL
 
-            Dim dtResult As New DataTable
+            Dim dtResult As DataTable
             Dim sbFilterQry As New System.Text.StringBuilder
 
             Dim dtDate, ToDate As DateTime
@@ -210,7 +208,6 @@ Partial Class Radiology_RadiologyResultStatus
                 End If
             End If
 
-            dtResult = New DataTable
             dtResult = objBL.GetResultStatus(Session("OutletCode"), Session("HoCode"), sbFilterQry.ToString)
 
             If dtResult.Rows.Count > 0 Then
@@ -252,15 +249,10 @@ Partial Class Radiology_RadiologyResultStatus
 
     <WebMethod()>
     Public Shared Function LoadAjax(ByVal paramData As Dictionary(Of String, String)) As String
-        Dim objBLL As New PAssessmentBLL
-        Dim objInvBLL As New InvestigationBLL
-        Dim objInsBLL As New InsuranceBLL
-
-        Dim dtResult As New DataTable
+        Dim dtResult As DataTable
         Dim sbstring As New System.Text.StringBuilder
         Dim objBL As New RadiologyBLL
 
-        sbstring.Append("")
         Try
             Select Case paramData("Type")
                 Case "Test"
@@ -310,8 +302,7 @@ Partial Class Radiology_RadiologyResultStatus
                         sbstring.AppendLine("</Ul>")
                     End If
                 Case "Radiologist"
-                    Dim rpObjBll As New RadiologyBLL
-                    dtResult = rpObjBll.GetMarkedRadiologists(HttpContext.Current.Session("UserCode"), HttpContext.Current.Session("HoCode"), paramData("sFilter"))
+                    dtResult = objBL.GetMarkedRadiologists(HttpContext.Current.Session("UserCode"), HttpContext.Current.Session("HoCode"), paramData("sFilter"))
                     If dtResult.Rows.Count > 0 Then
                         sbstring.AppendLine("<Ul>")
                         For Each row As DataRow In dtResult.Rows

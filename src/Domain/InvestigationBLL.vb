@@ -1,5 +1,0 @@
-Namespace Cylaza.Sysatro.CAS.Domain
-    ''' <summary>Not read by the Result Status page, which only creates it.</summary>
-    Public Class InvestigationBLL
-    End Class
-End Namespace
