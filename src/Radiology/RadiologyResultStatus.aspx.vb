@@ -78,7 +78,7 @@ Partial Class Radiology_RadiologyResultStatus
             Dim dtResult As DataTable
             Dim sbFilterQry As New System.Text.StringBuilder
 
-            Dim dtDate, ToDate As DateTime
+            Dim FromDate, ToDate As DateTime
             If txtPtNo.Value.Trim.Length > 0 Then
                 If cmbSearch.Value = "AW" Then
                     sbFilterQry.Append(" and billmast.PT_NO like '%" & SqlText(txtPtNo.Value.Trim) & "%' ")
@@ -97,7 +97,7 @@ Partial Class Radiology_RadiologyResultStatus
                 End If
             End If
             If txtFromDate.Value.Trim.Length > 0 Then
-                If _genFun.ConvertToDate(txtFromDate.Value.Trim, dtDate, "dd/MM/yyyy") = False Then
+                If _genFun.ConvertToDate(txtFromDate.Value.Trim, FromDate, "dd/MM/yyyy") = False Then
                     Throw New Exception("Invalid From Date Format")
                 End If
             End If
@@ -107,7 +107,7 @@ Partial Class Radiology_RadiologyResultStatus
                     Throw New Exception("Invalid To Date Format")
                 End If
             End If
-            If DateDiff("s", dtDate, ToDate) < 0 Then
+            If DateDiff("s", FromDate, ToDate) < 0 Then
                 _genFun.RunScript(Me, "ShowError('Warning','From date cannot be greater than To date');", True)
                 Exit Sub
             End If
@@ -117,7 +117,7 @@ Partial Class Radiology_RadiologyResultStatus
 
             Else
                 If txtFromDate.Value.Trim.Length > 0 And txtToDate.Value.Trim.Length > 0 Then
-                    sbFilterQry.Append(" AND billdetl.bmd_date BETWEEN TO_DATE ('" & dtDate.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "','dd/mm/yyyy') AND TO_DATE ('" & ToDate.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " 23:59:59','dd/mm/yyyy hh24:mi:ss') ")
+                    sbFilterQry.Append(" AND billdetl.bmd_date BETWEEN TO_DATE ('" & FromDate.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "','dd/mm/yyyy') AND TO_DATE ('" & ToDate.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " 23:59:59','dd/mm/yyyy hh24:mi:ss') ")
                 Else
                     sbFilterQry.Append(" AND billdetl.bmd_date BETWEEN TO_DATE ('" & Date.Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) & "','dd/mm/yyyy') AND TO_DATE ('" & Date.Now.ToString("dd/MM/yyyy", System.Globalization.CultureInfo.InvariantCulture) & " 23:59:59','dd/mm/yyyy hh24:mi:ss') ")
                 End If
@@ -235,11 +235,11 @@ Partial Class Radiology_RadiologyResultStatus
         FillRepeater()
     End Sub
 
-    Public Function CheckNull(ByVal Data As Object, ByVal D As Char) As String
+    Public Function CheckNull(ByVal Data As Object, ByVal AsDate As Char) As String
         If IsDBNull(Data) Then
             Return "-------"
         Else
-            If D = "Y" Then
+            If AsDate = "Y" Then
                 Return CDate(Data).ToString("dd/MM/yyyy")
             Else
                 Return Data
