@@ -74,7 +74,7 @@
                                     Bill No</label>
                             </td>
                             <td>
-                                <input class="Search" type="text" runat="server" style="width: 70%;" onblur="GetBIllNumber(this);"
+                                <input class="Search" type="text" runat="server" style="width: 70%;" onblur="GetBillNumber(this);"
                                     onkeypress="return NumbersOnly(event);" id="txtBillNo" maxlength="6" />
                             </td>
                         </tr>

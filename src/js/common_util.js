@@ -81,7 +81,7 @@ function GetNumber(input, length) {
     input.value = input.value.replace(/\D/g, '').substring(0, length);
 }
 
-function GetBIllNumber(input) {
+function GetBillNumber(input) {
     GetNumber(input, input.maxLength);
 }
 
